@@ -139,6 +139,8 @@ Module mdlBMICalculator
                         Else
                             Console.Clear()
                             Console.WriteLine("Wrong input! Please write correct number.")
+                            Console.WriteLine("Press enter to continue")
+                            Console.ReadLine()
                         End If
                     Loop
 
@@ -170,6 +172,8 @@ Module mdlBMICalculator
                         Else
                             Console.Clear()
                             Console.WriteLine("Wrong input! Please write correct number.")
+                            Console.WriteLine("Press enter to continue")
+                            Console.ReadLine()
                         End If
                     Loop
 
@@ -185,10 +189,9 @@ Module mdlBMICalculator
                     Console.WriteLine("Press 'enter' to go back to profile selection screen.")
                     Console.ReadLine()
                     Console.Clear()
-                    ' The profile screen comes back by calling this sub again instead of looping.
-                    ' The Do loop has no exit of its own, so the only ways out are option 4, which
-                    ' calls MainMenu, or ending the program.
-                    BMICalculation()
+                    ' The profile screen comes back through the Do loop, whose only ways out are
+                    ' option 4, which returns to the main menu, or ending the program.
+                    Continue Do
                 Case "2"
                     Console.Clear()
                     Console.WriteLine("Profile 2. Please enter your name.")
@@ -220,6 +223,8 @@ Module mdlBMICalculator
                         Else
                             Console.Clear()
                             Console.WriteLine("Wrong input! Please write correct number.")
+                            Console.WriteLine("Press enter to continue")
+                            Console.ReadLine()
                         End If
                     Loop
 
@@ -248,6 +253,8 @@ Module mdlBMICalculator
                         Else
                             Console.Clear()
                             Console.WriteLine("Wrong input! Please write correct number.")
+                            Console.WriteLine("Press enter to continue")
+                            Console.ReadLine()
                         End If
                     Loop
 
@@ -260,7 +267,7 @@ Module mdlBMICalculator
                     Console.WriteLine("Press 'enter' to go back to profile selection screen.")
                     Console.ReadLine()
                     Console.Clear()
-                    BMICalculation()
+                    Continue Do
                 Case "3"
                     Console.Clear()
                     Console.WriteLine("Profile 3. Please enter your name.")
@@ -292,6 +299,8 @@ Module mdlBMICalculator
                         Else
                             Console.Clear()
                             Console.WriteLine("Wrong input! Please write correct number.")
+                            Console.WriteLine("Press enter to continue")
+                            Console.ReadLine()
                         End If
                     Loop
 
@@ -320,6 +329,8 @@ Module mdlBMICalculator
                         Else
                             Console.Clear()
                             Console.WriteLine("Wrong input! Please write correct number.")
+                            Console.WriteLine("Press enter to continue")
+                            Console.ReadLine()
                         End If
                     Loop
 
@@ -332,11 +343,10 @@ Module mdlBMICalculator
                     Console.WriteLine("Press 'enter' to go back to profile selection screen.")
                     Console.ReadLine()
                     Console.Clear()
-                    BMICalculation()
+                    Continue Do
                 Case "4"
-                    ' This calls MainMenu rather than returning, so control never goes back to
-                    ' UserInput from this sub.
-                    MainMenu()
+                    ' This returns to UserInput, and the loop in MainMenu draws the menu again.
+                    Exit Sub
                 Case Else
                     Console.WriteLine("Wrong input, please enter correct option.")
                     Console.WriteLine("Press 'enter' to continue.")
@@ -359,32 +369,37 @@ Module mdlBMICalculator
             Select Case UserOption
                 Case "y"
                     ' Profiles 1 to 3 are written to this fixed path on each save, so earlier
-                    ' contents of the file are replaced. If the path cannot be opened, the
-                    ' constructor throws and nothing is written.
-                    Dim SR As New System.IO.StreamWriter("\\files.example\StudentHome\user\IT\BMICalculatorProfiles.txt")
-                    SR.WriteLine("Those are your previous profiles:")
+                    ' contents of the file are replaced. If the path cannot be opened, nothing is
+                    ' written, the user is told so and the profiles stay in memory.
+                    Try
+                        Dim SR As New System.IO.StreamWriter("\\files.example\StudentHome\user\IT\BMICalculatorProfiles.txt")
+                        SR.WriteLine("Those are your previous profiles:")
 
-                    ' All three profiles are written even if they were never calculated, and those
-                    ' come out as labels with empty values. Height is written in metres, matching
-                    ' the "m" label.
-                    For i = 1 To 3
-                        SR.WriteLine(i & ". " & UserInfo(i).Name)
-                        SR.WriteLine("Height. " & UserInfo(i).Height & "m")
-                        SR.WriteLine("Weight. " & UserInfo(i).Weight & "kg")
-                        SR.WriteLine("BMI. " & UserInfo(i).Result)
-                        SR.WriteLine("")
-                    Next
-                    ' The file is closed before the confirmation, so the text is flushed to disk
-                    ' by the time the user is told it was saved.
-                    SR.Close()
-                    Console.WriteLine("All profiles were saved. Press 'enter' to go back to main menu.")
+                        ' All three profiles are written even if they were never calculated, and those
+                        ' come out as labels with empty values. Height is written in metres, matching
+                        ' the "m" label.
+                        For i = 1 To 3
+                            SR.WriteLine(i & ". " & UserInfo(i).Name)
+                            SR.WriteLine("Height. " & UserInfo(i).Height & "m")
+                            SR.WriteLine("Weight. " & UserInfo(i).Weight & "kg")
+                            SR.WriteLine("BMI. " & UserInfo(i).Result)
+                            SR.WriteLine("")
+                        Next
+                        ' The file is closed before the confirmation, so the text is flushed to disk
+                        ' by the time the user is told it was saved.
+                        SR.Close()
+                        Console.WriteLine("All profiles were saved. Press 'enter' to go back to main menu.")
+                    Catch ex As Exception When TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException
+                        Console.WriteLine("The profiles could not be saved: " & ex.Message)
+                        Console.WriteLine("Press 'enter' to go back to main menu.")
+                    End Try
                     Console.ReadLine()
 
-                    ' Both "y" and "n" leave by calling MainMenu, so this loop repeats only after
+                    ' Both "y" and "n" return to the main menu, so this loop repeats only after
                     ' an answer that is neither.
-                    MainMenu()
+                    Exit Sub
                 Case "n"
-                    MainMenu()
+                    Exit Sub
                 ' Only "y" and "n" are accepted; anything else asks again.
                 Case Else
                     Console.WriteLine("Wrong input, please enter correct option.")
@@ -398,8 +413,8 @@ Module mdlBMICalculator
     End Sub
 
     ''' <summary>
-    ''' This is the only handler that returns normally to UserInput, so the menu is redrawn by the
-    ''' loop in MainMenu.
+    ''' Like the other handlers, this returns to UserInput, so the menu is redrawn by the loop in
+    ''' MainMenu.
     ''' </summary>
     Sub DisplayBMI()
 
@@ -421,7 +436,7 @@ Module mdlBMICalculator
 
     ''' <summary>
     ''' Each help page waits for Enter and then clears, returning to this list. Only option 6
-    ''' leaves, by calling MainMenu.
+    ''' leaves, returning to the main menu.
     ''' </summary>
     Sub HelpMenu()
 
@@ -485,8 +500,8 @@ Module mdlBMICalculator
                     Console.ReadLine()
                     Console.Clear()
                 Case "6"
-                    ' Like the other menus, this goes back by calling MainMenu, not by returning.
-                    MainMenu()
+                    ' Like the other menus, this goes back by returning to UserInput.
+                    Exit Sub
                 Case Else
                     Console.WriteLine("Wrong input, please enter correct option.")
                     Console.WriteLine("Press 'enter' to continue.")

@@ -41,7 +41,7 @@ Public Class BMICalculatorTests
 
     <Fact>
     Sub CalculateBmiChecksHeightAndWeightForEachProfile()
-        Dim output = Run("1", "1", "Ann", "abc", "400", "", "-5", "", "0", "", "180", "300", "", "81", "",
+        Dim output = Run("1", "1", "Ann", "abc", "", "400", "", "-5", "", "0", "", "180", "300", "", "81", "",
                          "2", "Bob", "150", "45", "", "7", "", "4", "5")
         Assert.Contains("Wrong input! Please write correct number.", output)
         Assert.Contains("Wrong input! Number is too small.", output)
@@ -61,13 +61,17 @@ Public Class BMICalculatorTests
     End Sub
 
     <Fact>
-    Sub SaveResultAsksAgainGoesBackAndWritesAllProfiles()
+    Sub SaveResultAsksAgainGoesBackWritesAllProfilesAndSurvivesAnUnwritablePath()
         Dim output = Run("2", "x", "", "n", "1", "1", "Ann", "150", "45", "", "4", "2", "y", "", "5")
         Assert.Contains(WrongInput, output)
         Assert.Contains("All profiles were saved.", output)
-        Dim saved = File.ReadAllText(Path.Combine(WorkDir, "\\files.example\StudentHome\user\IT\BMICalculatorProfiles.txt"))
+        Dim savePath = Path.Combine(WorkDir, "\\files.example\StudentHome\user\IT\BMICalculatorProfiles.txt")
+        Dim saved = File.ReadAllText(savePath)
         Assert.StartsWith(String.Join(vbLf, "Those are your previous profiles:", "1. Ann", "Height. 1.5m",
                                       "Weight. 45kg", "BMI. 20", "", "2. ", "Height. m"), saved)
+        File.Delete(savePath)
+        Directory.CreateDirectory(savePath)
+        Assert.Contains("The profiles could not be saved", Run("2", "y", "", "5"))
     End Sub
 
     <Fact>
